@@ -469,6 +469,7 @@ Public Class mFrmMT0887
             ' This pre-sets the second option of check group 1, which is 店舗合計 in the default
             ' definition.
             .gudtチェックボックス項目Data(C_チェック1).mblnchkNm2_Chk = True
+            Call subCommand_処理()
 
             'パフォーマンス低下回避のため
             .ShowDialog()           'プリント範囲を表示 
@@ -1391,7 +1392,6 @@ Public Class mFrmMT0887
                 Case C_F終了
                     glngIni担当者 = .glngIni担当者
                     .Close()
-                    Me.Close()
                 Case C_F印刷
                     If Fnc実行条件チェック() = True Then
                         Call sub問合せ実行処理()
