@@ -1,5 +1,8 @@
 Imports Npgsql
 
+'The tests share one database and the program's folder.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the real program: data from db/schema.sql, then Load and Shown of mFrmMT0887 in a child process
 ''' started from the program's folder, with the test's steps run inside the print-range dialog.
