@@ -78,7 +78,7 @@ Namespace Frm買掛売掛明細
             tmr実行.Stop()
             Me.Refresh()
             Call sub問合せ実行()
-            Me.Close()
+            Me.DialogResult = DialogResult.OK
         End Sub
 #End Region
 

@@ -24,14 +24,14 @@ Public Class mFrmRptPrint
                     .Printer.PrinterName = gstrPrinterNm        '空なら通常使うプリンター
                     .Print(False, False)
                 End With
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
 
             Case 3
                 '*** ＰＤＦ ***
                 Dim objPdf As New DataDynamics.ActiveReports.Export.Pdf.PdfExport
                 objPdf.Export(mrptMT0887.Document, gobjCommDB.mstrCSV_Write_File_Name)
                 objPdf = Nothing
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
 
     End Sub

@@ -57,7 +57,7 @@ Public Class JobTests
                 WhenOpen("印刷プレビュー",
                     Sub(f)
                         strPages = Controls(Of TextBox)(f)(0).Text
-                        f.Close()
+                        f.DialogResult = DialogResult.Cancel
                     End Sub)
                 Press(frm, 5)
             End Sub)
