@@ -1370,8 +1370,8 @@ Public Class mFrmMT0887
 
     Public Sub gFrmプリント範囲_Out(ByVal e As Integer)
         Dim intReault As Integer
-        ' frmパス is created once per call and set to Nothing after its dialog, so each branch shows
-        ' it at most once.
+        ' frmパス is created once per call and disposed and set to Nothing after its dialog, so each
+        ' branch shows it at most once.
         Dim frmパス As mFrmRptPrint = New mFrmRptPrint()
         Dim intHoshu As Integer = 0
         intReault = 0
@@ -1401,6 +1401,7 @@ Public Class mFrmMT0887
                         If mdecRec_Cnt > 0 Then
                             gintPrintType = 1
                             frmパス.ShowDialog()
+                            frmパス.Dispose()
                             frmパス = Nothing
                         Else
                             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
@@ -1430,6 +1431,7 @@ Public Class mFrmMT0887
                             .CntFP.Refresh()
                             gintPrintType = 2
                             frmパス.ShowDialog()
+                            frmパス.Dispose()
                             frmパス = Nothing
                             objMsg = gobjCommDB
 
@@ -1464,18 +1466,19 @@ Public Class mFrmMT0887
                             If intReault = 0 Then
                                 gintPrintType = 3
                                 frmパス.ShowDialog()
+                                frmパス.Dispose()
                                 frmパス = Nothing
+
+
+                                objMsg = gobjCommDB
+
+                                If objMsg.FncGET_MSG(C_レジF, C_レジF) = True Then
+                                    '--Message Call
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = objMsg.mstrMsg_1
+                                End If
+                                objMsg = Nothing
+                                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                             End If
-
-
-                            objMsg = gobjCommDB
-
-                            If objMsg.FncGET_MSG(C_レジF, C_レジF) = True Then
-                                '--Message Call
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = objMsg.mstrMsg_1
-                            End If
-                            objMsg = Nothing
-                            gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                         Else
                             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
