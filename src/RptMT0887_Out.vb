@@ -396,10 +396,6 @@ Public Class RptMT0887_Out
     Private Sub RptMT0887_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
 
-        '項目数の取得
-        Dim tgColmns As Integer = gdtbMain.Columns.Count
-        Dim tghikisuu As Integer = 0
-
         '終了判定(行数カウンターがデータテーブルの行数を超えたらReportオブジェクトのEOFにTrueを返して終了通知する)
         If mintI > mintDitailMax - 1 Then
             eArgs.EOF = True

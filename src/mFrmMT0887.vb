@@ -856,7 +856,6 @@ Public Class mFrmMT0887
 
 
     Private Sub subＣＳＶ書出処理()
-        Dim strPOnm As String
         Dim intReault As Integer
 
         With gobjCommDB
@@ -885,7 +884,6 @@ Public Class mFrmMT0887
         '------------------------------------------------
         gobjCommDB.pfcCSV_Write_Main()
 
-        strPOnm = gobjCommDB.mstrCSV_Write_File_Name
         intReault = gobjCommDB.mintCSV_Write_Status
 
         ' Only status 0 leads to writing. Statuses 1, 2 and anything else show messages 21, 22 and
@@ -942,7 +940,6 @@ Public Class mFrmMT0887
 
     Private Function fncCSV_Write_Head() As Boolean
         Dim strHead As String
-        Dim strBUfFer As String
 
         'TITLE
         strHead = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & gstrPGMID & ")" & vbCrLf
@@ -992,13 +989,9 @@ Public Class mFrmMT0887
     End Function
 #Region "fncCSV_Write_Item 買掛管理データ書込み"
     Private Function fncCSV_Write_Item() As Boolean
-        Dim intData_Max As Integer
         Dim strBUfFer As String
-        Dim decWk金額 As Decimal
         Dim intCo As Integer
 
-        intData_Max = gdtbMain.Columns.Count
-        decWk金額 = Nothing
         intCo = 0
 
         '------------------------------------------------
@@ -1327,9 +1320,6 @@ Public Class mFrmMT0887
     Private Sub subMain_Insert_伝票年(ByVal Row As DataRow, ByVal intTenpo As Integer)
 
         Dim drNew As DataRow
-        Dim intSire As Integer
-
-        intSire = Row("GTENPO")
 
         drNew = gdtbMain.NewRow()
         drNew("TENPO") = intTenpo                                          '店舗番号
@@ -1373,7 +1363,6 @@ Public Class mFrmMT0887
         ' frmパス is created once per call and disposed and set to Nothing after its dialog, so each
         ' branch shows it at most once.
         Dim frmパス As mFrmRptPrint = New mFrmRptPrint()
-        Dim intHoshu As Integer = 0
         intReault = 0
 
         With gFrmプリント範囲
@@ -1507,10 +1496,6 @@ Public Class mFrmMT0887
     End Sub
 
     Public Sub gFrmプリント範囲_TxtIn(ByVal e As Integer)
-        Dim intTagNo As Integer
-        intTagNo = e
-
-
     End Sub
 
 #Region "実行条件チェック"
@@ -1519,14 +1504,12 @@ Public Class mFrmMT0887
         Dim intCnt As Integer
         Dim intSiireFrom As Integer
         Dim intSiireTo As Integer
-        Dim strSiire_Name As String
 
         Fnc実行条件チェック = True
         ' Supplier code text is converted to Integer implicitly, so empty or non-numeric text
         ' throws.
         intSiireFrom = gFrmプリント範囲.txt仕入先From.Text
         intSiireTo = gFrmプリント範囲.txt仕入先To.Text
-        strSiire_Name = Replace(gFrmプリント範囲.lbl仕入先.Text, "*", "")
 
         gblnTenpo_Item = gFrmプリント範囲.chk1_1.Checked
         gblnTenpo_All = gFrmプリント範囲.chk1_2.Checked
@@ -1580,8 +1563,6 @@ Public Class mFrmMT0887
 #Region "対象仕入先条件取得"
     Private Sub sub対象仕入先条件取得(ByVal intMax As Integer)
         Dim intI As Integer
-        Dim intS As Integer
-        Dim intE As Integer
         Dim intj As Integer
         Dim intSime As Integer
         Dim rowSIIRE As DataRow
@@ -1702,9 +1683,6 @@ Public Class mFrmMT0887
 #Region "sub買掛売掛明細_共通項目作成"
     Private Sub sub買掛売掛明細_共通項目作成()
 
-        Dim strBaraType1 As String
-        Dim strBaraType2 As String
-
         With gFrm買掛売掛明細
             'with-------------------------------------------------------
             .gParaヒント(4).strHinto = " /*+ INDEX(urtzm urtzm_idx_1) */ "
@@ -1737,7 +1715,6 @@ Public Class mFrmMT0887
     ''' routine's status, with the same message mapping as the CSV writer.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strPOnm As String
         Dim intReault As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"          'データファイル名
@@ -1753,7 +1730,6 @@ Public Class mFrmMT0887
         '------------------------------------------------
         gobjCommDB.pfcCSV_Write_Main()
 
-        strPOnm = gobjCommDB.mstrCSV_Write_File_Name
         intReault = gobjCommDB.mintCSV_Write_Status
 
         If intReault = 0 Then
@@ -1805,7 +1781,6 @@ Public Class mFrmMT0887
     ''' supplier.
     ''' </summary>
     Private Sub sub問合せ実行処理()
-        Dim intTenpo As Integer
         Dim strOrder As String
         Dim intI As Integer
 
