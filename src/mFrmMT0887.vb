@@ -1171,7 +1171,7 @@ Public Class mFrmMT0887
 #Region "subMain_Update_前残"
     Private Sub subMain_Update_前残(ByVal rowFind As DataRow, ByVal ROW As DataRow)
 
-        rowFind("ZENZAN") = Decimal.Add(CDec(rowFind("ZENZAN")), CDec(ROW("TOT1_KURI")))
+        rowFind("ZENZAN") = CDec(rowFind("ZENZAN")) + CDec(ROW("TOT1_KURI"))
         ' ZAN starts out equal to the carried balance. sub伝票合計取得 runs after this for the same
         ' supplier and rebuilds ZAN from ZENZAN, SIIRE, TAX and HARAI. If the totals fetch ran
         ' first, this line would drop their effect from ZAN.
@@ -1258,22 +1258,22 @@ Public Class mFrmMT0887
         ' them. The same returns also accumulate alone in HENPIN, so HENPIN is contained in SIIRE
         ' rather than added to it. Example: purchases 800 and returns -50 give SIIRE 750 and
         ' HENPIN -50.
-        rowFind("SIIRE") = Decimal.Add(Decimal.Add(CDec(rowFind("SIIRE")), CDec(ROW("K_MEISAI_SIIRE"))), CDec(ROW("K_MEISAI_HENPIN")))
-        rowFind("TAX") = Decimal.Add(CDec(rowFind("TAX")), CDec(ROW("K_MEISAI_TAX")))
-        rowFind("HARAI") = Decimal.Add(CDec(rowFind("HARAI")), CDec(ROW("K_MEISAI_HARAI")))
+        rowFind("SIIRE") = CDec(rowFind("SIIRE")) + CDec(ROW("K_MEISAI_SIIRE")) + CDec(ROW("K_MEISAI_HENPIN"))
+        rowFind("TAX") = CDec(rowFind("TAX")) + CDec(ROW("K_MEISAI_TAX"))
+        rowFind("HARAI") = CDec(rowFind("HARAI")) + CDec(ROW("K_MEISAI_HARAI"))
 
         ' ZAN is recomputed from the running totals on every call rather than incremented, so
         ' several source rows for one key still give one consistent balance. Example: ZENZAN 1000,
         ' SIIRE 500, TAX 40 and HARAI 300 give ZAN 1240.
-        rowFind("ZAN") = Decimal.Subtract(Decimal.Add(Decimal.Add(CDec(rowFind("ZENZAN")), CDec(rowFind("SIIRE"))), CDec(rowFind("TAX"))), CDec(rowFind("HARAI")))
+        rowFind("ZAN") = CDec(rowFind("ZENZAN")) + CDec(rowFind("SIIRE")) + CDec(rowFind("TAX")) - CDec(rowFind("HARAI"))
 
 
-        rowFind("HENPIN") = Decimal.Add(CDec(rowFind("HENPIN")), CDec(ROW("K_MEISAI_HENPIN")))
+        rowFind("HENPIN") = CDec(rowFind("HENPIN")) + CDec(ROW("K_MEISAI_HENPIN"))
 
         ' GENKIN sums cash purchases and cash returns. MONTH on the next line adds all four
         ' amounts, e.g. 800 + (-50) + 200 + 0 = 950.
-        rowFind("GENKIN") = Decimal.Add(Decimal.Add(CDec(rowFind("GENKIN")), CDec(ROW("K_MEISAI_GSIIRE"))), CDec(ROW("K_MEISAI_GHENPIN")))
-        rowFind("MONTH") = Decimal.Add(Decimal.Add(Decimal.Add(Decimal.Add(CDec(rowFind("MONTH")), CDec(ROW("K_MEISAI_SIIRE"))), CDec(ROW("K_MEISAI_HENPIN"))), CDec(ROW("K_MEISAI_GSIIRE"))), CDec(ROW("K_MEISAI_GHENPIN")))
+        rowFind("GENKIN") = CDec(rowFind("GENKIN")) + CDec(ROW("K_MEISAI_GSIIRE")) + CDec(ROW("K_MEISAI_GHENPIN"))
+        rowFind("MONTH") = CDec(rowFind("MONTH")) + CDec(ROW("K_MEISAI_SIIRE")) + CDec(ROW("K_MEISAI_HENPIN")) + CDec(ROW("K_MEISAI_GSIIRE")) + CDec(ROW("K_MEISAI_GHENPIN"))
 
     End Sub
 #End Region
@@ -1353,7 +1353,7 @@ Public Class mFrmMT0887
 
         ' YEAR adds the same four amounts as MONTH. They come from the query in sub伝票年取得, whose
         ' range starts at the fiscal-year start and ends at the period end.
-        rowFind("YEAR") = Decimal.Add(Decimal.Add(Decimal.Add(Decimal.Add(CDec(rowFind("YEAR")), CDec(ROW("K_MEISAI_SIIRE"))), CDec(ROW("K_MEISAI_HENPIN"))), CDec(ROW("K_MEISAI_GSIIRE"))), CDec(ROW("K_MEISAI_GHENPIN")))
+        rowFind("YEAR") = CDec(rowFind("YEAR")) + CDec(ROW("K_MEISAI_SIIRE")) + CDec(ROW("K_MEISAI_HENPIN")) + CDec(ROW("K_MEISAI_GSIIRE")) + CDec(ROW("K_MEISAI_GHENPIN"))
 
     End Sub
 #End Region
