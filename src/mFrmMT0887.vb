@@ -1895,9 +1895,7 @@ Public Class mFrmMT0887
 #End Region
 #Region "sub前残高取得"
     Private Sub sub前残高取得(ByVal intI As Integer)
-        Dim Cls姉 As Frm買掛売掛明細.mFrm買掛売掛明細 = gFrm買掛売掛明細
-
-        With Cls姉
+        With gFrm買掛売掛明細
             .subPara_new()      'Para初期化
             .gintDataTableNo = 1
             .gintBaraType = C_基本
@@ -1957,11 +1955,10 @@ Public Class mFrmMT0887
         Dim intROW As Integer
         Dim intI As Integer
         Dim ROW As DataRow
-        Dim Cls姉 As Frm買掛売掛明細.mFrm買掛売掛明細 = gFrm買掛売掛明細
 
         intROW = gFrm買掛売掛明細.gudtOutTable_1.Rows.Count
         If intROW Then  '１件以上の時
-            With Cls姉
+            With gFrm買掛売掛明細
                 For intI = 0 To intROW - 1
                     ROW = .gudtOutTable_1.Rows(intI)
 
@@ -1978,10 +1975,8 @@ Public Class mFrmMT0887
 #End Region
 #Region "sub伝票合計取得"
     Private Sub sub伝票合計取得(ByVal intI As Integer)
-        Dim Cls姉 As Frm買掛売掛明細.mFrm買掛売掛明細 = gFrm買掛売掛明細
 
-
-        With Cls姉
+        With gFrm買掛売掛明細
             .subPara_new()      'Para初期化
             .gintDataTableNo = 1
             .gintBaraType = C_基本
@@ -2027,11 +2022,10 @@ Public Class mFrmMT0887
         Dim intROW As Integer
         Dim intI As Integer
         Dim ROW As DataRow
-        Dim Cls姉 As Frm買掛売掛明細.mFrm買掛売掛明細 = gFrm買掛売掛明細
 
         intROW = gFrm買掛売掛明細.gudtOutTable_1.Rows.Count
         If intROW Then  '１件以上の時
-            With Cls姉
+            With gFrm買掛売掛明細
                 For intI = 0 To intROW - 1
                     ROW = .gudtOutTable_1.Rows(intI)
                     Call Sub伝票合計データ_Set(ROW)
@@ -2043,10 +2037,9 @@ Public Class mFrmMT0887
 #End Region
 #Region "sub伝票年取得"
     Private Sub sub伝票年取得(ByVal intI As Integer)
-        Dim Cls姉 As Frm買掛売掛明細.mFrm買掛売掛明細 = gFrm買掛売掛明細
         Dim Cls日 As cls共通.mCls日付管理
 
-        With Cls姉
+        With gFrm買掛売掛明細
             .subPara_new()      'Para初期化
             .gintDataTableNo = 1
             .gintBaraType = C_基本
@@ -2110,11 +2103,10 @@ Public Class mFrmMT0887
         Dim intROW As Integer
         Dim intI As Integer
         Dim ROW As DataRow
-        Dim Cls姉 As Frm買掛売掛明細.mFrm買掛売掛明細 = gFrm買掛売掛明細
 
         intROW = gFrm買掛売掛明細.gudtOutTable_1.Rows.Count
         If intROW Then  '１件以上の時
-            With Cls姉
+            With gFrm買掛売掛明細
                 For intI = 0 To intROW - 1
                     ROW = .gudtOutTable_1.Rows(intI)
                     Call Sub伝票年データ_Set(ROW)
