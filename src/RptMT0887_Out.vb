@@ -469,18 +469,15 @@ Public Class RptMT0887_Out
     '*** 背景色の切り替え処理 ***
     Private Sub subChabgeColor()
 
-        ' Left unassigned, so it holds Color.Empty and plain rows get no fill.
-        Dim tgColor As Color
-
         ' Flips shading on every formatted detail row, and the store footer gets the opposite
         ' shade. Because it follows the count of formatted rows, a store's first row may be shaded
         ' or plain.
         If (Detail.BackColor = Color.Gainsboro) Then
-            Detail.BackColor = tgColor
+            Detail.BackColor = Color.Empty
             GrpFTENPO.BackColor = Color.Gainsboro
         Else
             Detail.BackColor = Color.Gainsboro
-            GrpFTENPO.BackColor = tgColor
+            GrpFTENPO.BackColor = Color.Empty
         End If
 
     End Sub
