@@ -35,7 +35,7 @@ Public Class RptMT0887_Out
     ''' InitializeReport; gdtbMain must already hold every row by then, since rows added later are
     ''' never fetched.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
     Private mintMaxPage As Integer
     Private mintPage As Integer
     Private mbln1LinePrint As Boolean 'True = 1行目印刷　False = 2行目印刷
@@ -386,18 +386,18 @@ Public Class RptMT0887_Out
 
 
         ' Sets the progress bar maximum to the row count; FetchData moves slot 1 up to it.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 
     '2014/09/18 ADD BEGIN
     '↓↓2014/11/13 UPD BEGIN
     '*** テーブルのデータを取得していく処理 ***
-    Private Sub RptMT0887_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptMT0887_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
 
         '終了判定(行数カウンターがデータテーブルの行数を超えたらReportオブジェクトのEOFにTrueを返して終了通知する)
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -460,14 +460,14 @@ Public Class RptMT0887_Out
 
         '↓↓2014/11/21 ADD BEGIN
         ' 背景色の切り替え処理
-        Call subChabgeColor()
+        Call subChangeColor()
         '↑↑2014/11/21 ADD END
 
     End Sub
 
     '↓↓2014/11/21 ADD BEGIN
     '*** 背景色の切り替え処理 ***
-    Private Sub subChabgeColor()
+    Private Sub subChangeColor()
 
         ' Flips shading on every formatted detail row, and the store footer gets the opposite
         ' shade. Because it follows the count of formatted rows, a store's first row may be shaded
