@@ -856,7 +856,7 @@ Public Class mFrmMT0887
 
 
     Private Sub subＣＳＶ書出処理()
-        Dim intReault As Integer
+        Dim intResult As Integer
 
         With gobjCommDB
             ' The C_ constants also serve as message numbers by value, here 26.
@@ -884,11 +884,11 @@ Public Class mFrmMT0887
         '------------------------------------------------
         gobjCommDB.pfcCSV_Write_Main()
 
-        intReault = gobjCommDB.mintCSV_Write_Status
+        intResult = gobjCommDB.mintCSV_Write_Status
 
         ' Only status 0 leads to writing. Statuses 1, 2 and anything else show messages 21, 22 and
         ' 20.
-        If intReault = 0 Then
+        If intResult = 0 Then
 
             If fncCSV_Write_Head() = True Then
 
@@ -910,7 +910,7 @@ Public Class mFrmMT0887
                     gstrIniCSV_WRITE_PATHLast = gobjCommDB.mstrCSV_Write_Path       '書き出し先ディレクトリを記憶
                 End If
             End If
-        ElseIf intReault = 1 Then
+        ElseIf intResult = 1 Then
             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
             If objMsg.FncGET_MSG(C_担当者F, C_担当者F) = True Then
@@ -919,7 +919,7 @@ Public Class mFrmMT0887
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             objMsg = Nothing
 
-        ElseIf intReault = 2 Then
+        ElseIf intResult = 2 Then
             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
             If objMsg.FncGET_MSG(C_担当者T, C_担当者T) = True Then
@@ -967,14 +967,14 @@ Public Class mFrmMT0887
         End If
     End Function
     Private Function fncCSV_Write_Title() As Boolean
-        Dim strBUfFer As String
+        Dim strBuffer As String
 
         ' The title has 13 columns: store code and store name, then supplier code and name under
         ' one caption, then the nine amounts in the row writer's order.
-        strBUfFer = "店舗,店舗名称,仕　　入　　先,,"
-        strBUfFer = strBUfFer + "繰越残高,掛仕入,消費税,支払,買掛残高,掛返品仕入,現金仕入,当月仕入合計,当年仕入合計"
+        strBuffer = "店舗,店舗名称,仕　　入　　先,,"
+        strBuffer = strBuffer + "繰越残高,掛仕入,消費税,支払,買掛残高,掛返品仕入,現金仕入,当月仕入合計,当年仕入合計"
 
-        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strBUfFer) Then
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strBuffer) Then
             fncCSV_Write_Title = True
         Else
             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
@@ -989,7 +989,7 @@ Public Class mFrmMT0887
     End Function
 #Region "fncCSV_Write_Item 買掛管理データ書込み"
     Private Function fncCSV_Write_Item() As Boolean
-        Dim strBUfFer As String
+        Dim strBuffer As String
         Dim intCo As Integer
 
         intCo = 0
@@ -1007,34 +1007,34 @@ Public Class mFrmMT0887
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
 
-            strBUfFer = ""
+            strBuffer = ""
 
 
             ' The all-store row (99999) is written with an empty store code and 店舗合計 as the name.
             If CInt(ROW.Item("TENPO")) = 99999 Then
-                strBUfFer = strBUfFer & ","
-                strBUfFer = strBUfFer & "店舗合計,"
+                strBuffer = strBuffer & ","
+                strBuffer = strBuffer & "店舗合計,"
             Else
-                strBUfFer = strBUfFer + ROW.Item("TENPO").ToString + ","
-                strBUfFer = strBUfFer + gFnc店舗名称取得(CInt(ROW.Item("TENPO"))) + ","
+                strBuffer = strBuffer + ROW.Item("TENPO").ToString + ","
+                strBuffer = strBuffer + gFnc店舗名称取得(CInt(ROW.Item("TENPO"))) + ","
             End If
 
             ' Every data row ends with a trailing comma, one field more than the title.
-            strBUfFer = strBUfFer + ROW.Item("SIIRECD").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("SIIRENM").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("ZENZAN").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("SIIRE").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("TAX").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("HARAI").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("ZAN").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("HENPIN").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("GENKIN").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("MONTH").ToString + ","
-            strBUfFer = strBUfFer + ROW.Item("YEAR").ToString + ","
+            strBuffer = strBuffer + ROW.Item("SIIRECD").ToString + ","
+            strBuffer = strBuffer + ROW.Item("SIIRENM").ToString + ","
+            strBuffer = strBuffer + ROW.Item("ZENZAN").ToString + ","
+            strBuffer = strBuffer + ROW.Item("SIIRE").ToString + ","
+            strBuffer = strBuffer + ROW.Item("TAX").ToString + ","
+            strBuffer = strBuffer + ROW.Item("HARAI").ToString + ","
+            strBuffer = strBuffer + ROW.Item("ZAN").ToString + ","
+            strBuffer = strBuffer + ROW.Item("HENPIN").ToString + ","
+            strBuffer = strBuffer + ROW.Item("GENKIN").ToString + ","
+            strBuffer = strBuffer + ROW.Item("MONTH").ToString + ","
+            strBuffer = strBuffer + ROW.Item("YEAR").ToString + ","
 
             ' Writing stops at the first failed row and returns False, so the folder is not
             ' remembered.
-            If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strBUfFer) Then
+            If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strBuffer) Then
             Else
                 Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
@@ -1359,11 +1359,11 @@ Public Class mFrmMT0887
 #End Region
 
     Public Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        Dim intReault As Integer
+        Dim intResult As Integer
         ' frmパス is created once per call and disposed and set to Nothing after its dialog, so each
         ' branch shows it at most once.
         Dim frmパス As mFrmRptPrint = New mFrmRptPrint()
-        intReault = 0
+        intResult = 0
 
         With gFrmプリント範囲
             .CntFP.mcntFPintPbar(1) = 0             'プログレスバーのクリア
@@ -1451,8 +1451,8 @@ Public Class mFrmMT0887
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
 
                             ' The viewer opens for PDF only when subPDFFile_Out returns status 0.
-                            intReault = subPDFFile_Out()
-                            If intReault = 0 Then
+                            intResult = subPDFFile_Out()
+                            If intResult = 0 Then
                                 gintPrintType = 3
                                 frmパス.ShowDialog()
                                 frmパス.Dispose()
@@ -1715,7 +1715,7 @@ Public Class mFrmMT0887
     ''' routine's status, with the same message mapping as the CSV writer.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim intReault As Integer
+        Dim intResult As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"          'データファイル名
         gobjCommDB.mstrCSV_Write_Path = gstrIniPDF_PATH       '書き出し先ディレクトリの指定
@@ -1730,9 +1730,9 @@ Public Class mFrmMT0887
         '------------------------------------------------
         gobjCommDB.pfcCSV_Write_Main()
 
-        intReault = gobjCommDB.mintCSV_Write_Status
+        intResult = gobjCommDB.mintCSV_Write_Status
 
-        If intReault = 0 Then
+        If intResult = 0 Then
             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
             If objMsg.FncGET_MSG(C_レジF, C_レジF) = True Then
@@ -1741,7 +1741,7 @@ Public Class mFrmMT0887
             End If
             objMsg = Nothing
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
-        ElseIf intReault = 1 Then
+        ElseIf intResult = 1 Then
 
             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
@@ -1751,7 +1751,7 @@ Public Class mFrmMT0887
             End If
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             objMsg = Nothing
-        ElseIf intReault = 2 Then
+        ElseIf intResult = 2 Then
             Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
 
             If objMsg.FncGET_MSG(C_クラスF, C_クラスF) = True Then
@@ -1771,7 +1771,7 @@ Public Class mFrmMT0887
             objMsg = Nothing
         End If
 
-        subPDFFile_Out = intReault
+        subPDFFile_Out = intResult
     End Function
 #End Region
 
