@@ -485,12 +485,12 @@ Public Class mFrmMT0887
             ' 5 picks that option. An empty or non-numeric field, 0, 6 or any other number picks
             ' option 6. An empty command line gives "" here, which VB treats as equal to Nothing.
             If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
-                If gudtCommandData(1).mstrConnand = Nothing Then
+                If gudtCommandData(1).mstrCommand = Nothing Then
                     .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
-                ElseIf IsNumeric(gudtCommandData(1).mstrConnand) = False Then
+                ElseIf IsNumeric(gudtCommandData(1).mstrCommand) = False Then
                     .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
                 Else
-                    Select Case CInt(gudtCommandData(1).mstrConnand)
+                    Select Case CInt(gudtCommandData(1).mstrCommand)
                         Case 0
                             .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
                         Case 1
@@ -686,15 +686,15 @@ Public Class mFrmMT0887
         For intI = 0 To strData.GetUpperBound(0)
             Select Case intI
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next intI
     End Sub

@@ -108,7 +108,7 @@ Public Module mdlMT0887
 
 #Region "画面定義データ"
     Public Structure CommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     Public Structure 項目Data
