@@ -1500,7 +1500,7 @@ Public Class mFrmMT0887
 
 #Region "実行条件チェック"
     Private Function Fnc実行条件チェック() As Boolean
-        Dim intRtn As Boolean
+        Dim blnRtn As Boolean
         Dim intCnt As Integer
         Dim intSiireFrom As Integer
         Dim intSiireTo As Integer
@@ -1534,8 +1534,8 @@ Public Class mFrmMT0887
 
                 ' dtbSiire receives the 帳合先 in the entered code range. An empty result sets the
                 ' count to 0, shows message 20 and stops.
-                intRtn = .Fnc帳合範囲_取得(dtbSiire, intSiireFrom, intSiireTo)
-                If intRtn Then
+                blnRtn = .Fnc帳合範囲_取得(dtbSiire, intSiireFrom, intSiireTo)
+                If blnRtn Then
                     intCnt = dtbSiire.Rows.Count
                     If intCnt = 0 Then
                         mdecRec_Cnt = 0
