@@ -84,14 +84,11 @@ Namespace Frm買掛売掛明細
 
 #Region "sub問合せ実行"
         Private Sub sub問合せ実行()
-            Dim strSQL As String
-
             gblnCancel = False
             Try
                 Using cmd As New Npgsql.NpgsqlCommand()
                     cmd.Connection = gcnnMate
-                    strSQL = fncSQL作成(cmd)
-                    cmd.CommandText = strSQL
+                    cmd.CommandText = fncSQL作成(cmd)
                     Using da As New Npgsql.NpgsqlDataAdapter(cmd)
                         If gintDataTableNo = 1 Then
                             gudtOutTable_1 = New DataTable
