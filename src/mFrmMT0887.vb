@@ -1469,10 +1469,7 @@ Public Class mFrmMT0887
                                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                             End If
                         Else
-                            Dim objMsg As clsCommDB.mclsCommDB = gobjCommDB
-
                             gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            objMsg = Nothing
 
                             .CntFP.cntsubFP_Disp(5)
                         End If
